@@ -1,7 +1,3 @@
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.Xml.Schema
-Imports System.Xml.Serialization
-
 Public Class JobTests
 
     Private Shared ReadOnly Prestamo() As String = {"2026", "Ana Perez", "RNE-001", "General", "3ro", "A", "MAT-3", "Matematica 3", "L. Gomez", "Santillana", "Matematica", "Luis", "2026-03-02"}
